@@ -101,7 +101,7 @@ Public Class UpdateAgentUtil
 
         'Using that extract the path.
         assemblyPath = System.Reflection.Assembly.GetExecutingAssembly.Location
-        appInstallDirectory = FileUtil.ExtractFolderPath(assemblyPath)
+        appInstallDirectory = Path.GetDirectoryName(assemblyPath)
 
         RegistryUtil.SetValue("SOFTWARE\IxneLia\" & applicationName & "\Installation", "Directory", appInstallDirectory)
     End Sub
@@ -148,7 +148,7 @@ Public Class UpdateAgentUtil
         placement = InStr(tempVersionString, ".")
         calculatedLong = calculatedLong + (1000 * CDbl(Left(tempVersionString, placement - 1)))
         tempVersionString = Mid(tempVersionString, placement + 1)
-        calculatedLong = calculatedLong + CDbl(Left(tempVersionString, placement))
+        calculatedLong = calculatedLong + CDbl(tempVersionString)
         Return calculatedLong
     End Function
 

@@ -82,7 +82,7 @@ namespace Javelin
 			}
 			catch(Exception ex)
 			{
-				logFile.logEvent("Error while checking for updates. " + ex.ToString(), SharedCode.LogFile.LogLevel.ESSENTIAL);
+				logFile.logEvent("Error while checking for updates. " + ex.ToString(), SharedCode.LogFile.LogLevel.Essential);
 				return false;
 			}
 		}
@@ -99,11 +99,11 @@ namespace Javelin
 		#region Essential Logging, Error Handling
 		public static void LogEssential(string text)
 		{
-			logFile.logEvent(text, SharedCode.LogFile.LogLevel.ESSENTIAL);
+			logFile.logEvent(text, SharedCode.LogFile.LogLevel.Essential);
 		}
 		public static void LogVerbose(string text)
 		{
-			logFile.logEvent(text, SharedCode.LogFile.LogLevel.VERBOSE);
+			logFile.logEvent(text, SharedCode.LogFile.LogLevel.Verbose);
 		}
         /// <summary>
         /// The log gets the heading, the message and the full exception. The user sees only the
