@@ -20,6 +20,14 @@ Public Class IniFile
             ByVal lpKeyName As String, _
             ByVal lpString As String, _
             ByVal lpFileName As String) As Boolean
+    ''' <summary>
+    ''' Mono copies a Declare's String arguments back after the call and fails on Nothing, so a
+    ''' deletion passes its null value through this plain import instead.
+    ''' </summary>
+    <DllImport("KERNEL32.DLL", EntryPoint:="WritePrivateProfileStringA", CharSet:=CharSet.Ansi)> _
+    Private Shared Function DeletePrivateProfileString(ByVal lpAppName As String, ByVal lpKeyName As String, _
+            ByVal lpString As IntPtr, ByVal lpFileName As String) As Boolean
+    End Function
 #End Region
 
 #Region "Variables"
@@ -66,12 +74,13 @@ Public Class IniFile
     ''' Passing Nothing as newValue deletes the key. Returns False when the write fails.
     ''' </summary>
     Public Function setIniParameter(ByVal section As String, ByVal parameter As String, ByVal newValue As String) As Boolean
+        If newValue Is Nothing Then Return DeletePrivateProfileString(section, parameter, IntPtr.Zero, fileLoc)
         Return WritePrivateProfileString(section, parameter, newValue, fileLoc)
     End Function
 
     Public Sub writeIniParameter(ByVal section As String, ByVal parameter As String, ByVal newValue As String)
         ' The result is discarded, so a failed write passes silently.
-        If WritePrivateProfileString(section, parameter, newValue, fileLoc) Then
+        If setIniParameter(section, parameter, newValue) Then
         End If
     End Sub
 
