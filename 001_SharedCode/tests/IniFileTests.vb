@@ -16,3 +16,18 @@ Public Class IniFileTests
         Assert.Equal("x", ini.getIniParameter("Cluster", "Other"))
     End Sub
 End Class
+
+Public Class NativeStandInTests
+    <Fact>
+    Public Sub SaveMemoryHandsBackFreeMemory()
+        Assert.NotEqual(0, Misc.SaveMemory())
+    End Sub
+
+    <Fact>
+    Public Sub IconsComeInTheAskedSize()
+        Assert.Equal(16, ExtractIcon.GetIcon("report.txt").Width)
+        Assert.Equal(32, ExtractIcon.GetIcon("report.txt", ExtractIcon.IconType.LargeIcon).Height)
+        Assert.Equal(16, ExtractIcon.ShellIcon(3).Width)
+        Assert.Equal(32, ExtractIcon.ShellIcon(3, True).Width)
+    End Sub
+End Class
