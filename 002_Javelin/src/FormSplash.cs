@@ -251,6 +251,7 @@ namespace Javelin
 							startProcess.StartInfo = start;
 							startProcess.Start();
 							System.Windows.Forms.Application.Exit();
+							return;
 						}
 						// Inform User that UpdateAgent is not found.
 						else
