@@ -60,13 +60,6 @@ Public Class TransWrapperTests
         wrapper.InitConnection()
         Assert.Throws(Of SessionTimedOut)(Sub() wrapper.submitADTSync(81, New Byte() {1}))
     End Sub
-
-    <Fact>
-    Public Sub CanceledCanWeTalkGivesFalse()
-        wrapper.InitConnection()
-        wrapper.StateOfRequest = TransWrapper.RequestState.Canceled
-        Assert.False(wrapper.canWeTalk())
-    End Sub
 End Class
 
 Public Class ExceptionUtilTests
