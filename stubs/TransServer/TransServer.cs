@@ -74,13 +74,13 @@ namespace TransServer
 			if (request.Url.AbsolutePath.EndsWith("/cluster.jsp"))
 			{
 				string file = request.QueryString["file"];
+				string update = file == null ? null : Path.Combine(DataFolder, "updates", Path.GetFileName(file));
 				if (request.QueryString["current.service"] == "transcription-1.2")
 					response.AddHeader("service.url", "http://localhost:" + request.Url.Port + "/transcription-1.2/hello");
-				else if (request.QueryString["appComponent"] == "updateAgent" && file != null
-					&& File.Exists(Path.Combine(DataFolder, "updates", Path.GetFileName(file))))
+				else if (request.QueryString["appComponent"] == "updateAgent" && update != null && File.Exists(update))
 				{
 					response.AddHeader("valid", "true");
-					body = File.ReadAllBytes(Path.Combine(DataFolder, "updates", Path.GetFileName(file)));
+					body = File.ReadAllBytes(update);
 				}
 			}
 			else if (request.HttpMethod == "POST")
