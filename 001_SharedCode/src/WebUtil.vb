@@ -38,7 +38,7 @@ Public Class WebUtil
         Dim location As Integer
         location = URL.IndexOf("/")
         If location > 0 Then
-            extractedPortion = URL.Substring(location, 1)
+            extractedPortion = Mid(URL, location + 2, 1)
             If extractedPortion = "/" Then
                 location = URL.IndexOf("/", location + 2)
             End If

@@ -61,6 +61,8 @@ Public Class WebTests
     Public Sub ExtractsTheServerPart()
         Assert.Equal("http://host:8080", WebUtil.ExtractServerFromURL("http://host:8080/cluster/cluster.jsp"))
         Assert.Equal("host", WebUtil.ExtractServerFromURL("host"))
+        Assert.Equal("localhost:8650", WebUtil.ExtractServerFromURL("localhost:8650/cluster/cluster.jsp"))
+        Assert.Equal("localhost:8650", WebUtil.ExtractServerFromURL("localhost:8650/"))
     End Sub
 
     <Fact>
