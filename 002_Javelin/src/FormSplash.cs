@@ -250,7 +250,7 @@ namespace Javelin
 							System.Diagnostics.ProcessStartInfo start = new System.Diagnostics.ProcessStartInfo(path, System.Windows.Forms.Application.ProductName);
 							startProcess.StartInfo = start;
 							startProcess.Start();
-							System.Windows.Forms.Application.Exit();
+							this.Invoke(new MethodInvoker(System.Windows.Forms.Application.Exit));
 							return;
 						}
 						// Inform User that UpdateAgent is not found.
