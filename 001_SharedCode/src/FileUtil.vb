@@ -61,12 +61,13 @@ Public Class FileUtil
         Dim uri As New Uri(filename)
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(uri)
         request.Timeout = timeout
-        Dim response As System.Net.WebResponse = request.GetResponse()
-        Dim s As Stream = response.GetResponseStream()
-        If response.Headers.Get("valid") Is Nothing Then
-            Throw New Exception("Unable to retrieve file: " & filename)
-        End If
-        Return StreamUtil.streamToByteArray(s)
+        Using response As System.Net.WebResponse = request.GetResponse()
+            Dim s As Stream = response.GetResponseStream()
+            If response.Headers.Get("valid") Is Nothing Then
+                Throw New Exception("Unable to retrieve file: " & filename)
+            End If
+            Return StreamUtil.streamToByteArray(s)
+        End Using
     End Function
 
     ''' <summary>
@@ -127,9 +128,9 @@ Public Class FileUtil
         ' If the file can be opened for exclusive access it means that the file
         ' is no longer locked by another process.
         Try
-            ' Append with write access leaves existing content untouched. FileShare.None fails if
-            ' any other handle is open.
-            Dim stream As FileStream = File.Open(filepath, FileMode.Append, FileAccess.Write, FileShare.None)
+            ' Open with write access leaves existing content untouched and fails for a missing file.
+            ' FileShare.None fails if any other handle is open.
+            Dim stream As FileStream = File.Open(filepath, FileMode.Open, FileAccess.Write, FileShare.None)
             stream.Close()
             Return False
         Catch ioex As FileNotFoundException
@@ -232,6 +233,7 @@ Public Class FileUtil
     Public Shared Function GetFileDate(ByVal Name As String) As Date
         Try
             Dim fiFileInfo As New FileInfo(Name)
+            If Not fiFileInfo.Exists Then Return Now
             Return fiFileInfo.CreationTime
         Catch ex As FileNotFoundException
             Return Now

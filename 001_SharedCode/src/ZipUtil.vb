@@ -52,16 +52,22 @@ Public Class ZipUtil
         Dim zipFile As ICSharpCode.SharpZipLib.Zip.ZipFile
 
         zipFile = New ICSharpCode.SharpZipLib.Zip.ZipFile(filename)
-        entry = zipFile.GetEntry(entryName)
+        Try
+            entry = zipFile.GetEntry(entryName)
 
-        If entry Is Nothing Then
-            Return Nothing
-        End If
+            If entry Is Nothing Then
+                Return Nothing
+            End If
 
-        fileStream = zipFile.GetInputStream(entry)
-        reader = New BinaryReader(fileStream)
-        ' CInt throws OverflowException for an entry over 2 GB.
-        fileBytes = reader.ReadBytes(CInt(entry.Size))
+            fileStream = zipFile.GetInputStream(entry)
+            reader = New BinaryReader(fileStream)
+            ' CInt throws OverflowException for an entry over 2 GB.
+            fileBytes = reader.ReadBytes(CInt(entry.Size))
+            reader.Close()
+        Finally
+            ' Closing the archive releases the file.
+            zipFile.Close()
+        End Try
 
         Return fileBytes
     End Function

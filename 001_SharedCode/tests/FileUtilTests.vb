@@ -29,6 +29,9 @@ Public Class FileUtilTests
         Assert.True(FileUtil.IsFolder(folder))
         Assert.False(FileUtil.IsFolder(target))
         Assert.False(FileUtil.IsLocked(target))
+        Dim missing As String = Path.Combine(folder, "none.txt")
+        Assert.Throws(Of FileNotFoundException)(Function() FileUtil.IsLocked(missing))
+        Assert.False(File.Exists(missing))
         Using open As FileStream = File.Open(target, FileMode.Open, FileAccess.Read, FileShare.None)
             Assert.True(FileUtil.IsLocked(target))
         End Using
@@ -96,6 +99,7 @@ Public Class ZipAndStreamTests
         File.WriteAllBytes(target, zip)
         Assert.Equal(content, ZipUtil.getZipEntry(target, "adt/entry.txt"))
         Assert.Null(ZipUtil.getZipEntry(target, "none.txt"))
+        Assert.False(FileUtil.IsLocked(target))
     End Sub
 
     <Fact>

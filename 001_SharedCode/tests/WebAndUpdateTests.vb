@@ -68,7 +68,10 @@ Public Class WebTests
     <Fact>
     Public Sub GetFileFromWebNeedsTheValidHeader()
         Assert.Equal(12, FileUtil.GetFileFromWeb(server.ClusterURL & "cluster.jsp?appComponent=updateAgent&file=App.txt").Length)
-        Assert.Throws(Of Exception)(Function() FileUtil.GetFileFromWeb(server.ClusterURL & "cluster.jsp?appComponent=updateAgent&file=Other.txt"))
+        ' Each refused download must let its connection go, or the third waits for a free one.
+        For attempt As Integer = 1 To 3
+            Assert.Throws(Of Exception)(Function() FileUtil.GetFileFromWeb(server.ClusterURL & "cluster.jsp?appComponent=updateAgent&file=Other.txt", 5000))
+        Next
     End Sub
 
     <Fact>
