@@ -50,7 +50,7 @@ Public Class TextUtil
 
             ' Quoted attribute values may contain ">". For example, <a title="x>y"> is removed
             ' whole.
-            objRegExp = New Regex("<(?:[^>'""]*|(['""]).*?\1)*>")
+            objRegExp = New Regex("<(?:[^>'""]|(['""]).*?\1)*>")
 
             newString = objRegExp.Replace(htmlText, "")
             objRegExp = Nothing
@@ -69,6 +69,7 @@ Public Class TextUtil
         Dim theTextSize As SizeF
         measureGraphics = theLabel.CreateGraphics()
         theTextSize = measureGraphics.MeasureString(text, theLabel.Font)
+        measureGraphics.Dispose()
         Return theTextSize
     End Function
 

@@ -14,6 +14,10 @@ Public Class TextUtilTests
         Assert.Equal("a b", TextUtil.RemoveHTMLComments("a<!-- x --> b<!-- x -->"))
         Assert.Equal("Hello world", TextUtil.RemoveAllHTML("<p title=""x>y"">Hello <!-- c --><b>world</b></p>" & vbCrLf))
         Assert.Throws(Of Exception)(Function() TextUtil.RemoveAllHTML("a --> <!-- b"))
+        Dim loneLessThan As String = "a < b" & New String("c"c, 40)
+        Dim strip As Threading.Tasks.Task(Of String) = Threading.Tasks.Task.Run(Function() TextUtil.RemoveAllHTML(loneLessThan))
+        Assert.True(strip.Wait(10000))
+        Assert.Equal(loneLessThan, strip.Result)
     End Sub
 
     <Fact>
