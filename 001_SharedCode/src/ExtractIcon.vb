@@ -63,9 +63,13 @@ Public Class ExtractIcon
     "ExtractIconEx" (ByVal lpszFile As String, ByVal nIconIndex As Integer, ByVal _
     phiconLarge() As IntPtr, ByVal phiconSmall() As IntPtr, ByVal nIcons As Integer) As Integer
 
+    ' Releases an icon handle that the shell created.
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     ''' <summary>
     ''' With UseFileAttributes the file need not exist, so the icon follows from the name alone.
-    ''' Icon.FromHandle does not take ownership of the returned handle.
+    ''' Icon.FromHandle does not take ownership of the returned handle, so the icon is copied and
+    ''' the handle destroyed.
     ''' </summary>
     Public Shared Function GetIcon(ByVal Path As String, Optional ByVal Ico As IconType = IconType.SmallIcon) As Icon
         ' Declare new instance of the FILEINFO Structure 
@@ -110,7 +114,8 @@ Public Class ExtractIcon
         ' Get the icon for the passed file 
         SHGetFileInfo(Path, 256, SHFI, Shsize, uFlags)
         ' Store the icon in a bitmap object for easy work (or output) 
-        Return Icon.FromHandle(SHFI.hIcon)
+        GetIcon = Icon.FromHandle(SHFI.hIcon).Clone()
+        DestroyIcon(SHFI.hIcon)
     End Function
 
     Public Shared Function GetEmbeddedIcon(ByVal strName As String) As Icon
@@ -146,11 +151,13 @@ Public Class ExtractIcon
         ExtractIconEx(executable, index, ptrOfLargeIcons, ptrOfSmallIcons, 1)
         If Large Then
             ' Retreive the icon into the memory of Large icons 
-            oIcon = Icon.FromHandle(ptrOfLargeIcons(0))
+            oIcon = Icon.FromHandle(ptrOfLargeIcons(0)).Clone()
         Else
             ' Retreive the small icon into icon format in my memory 
-            oIcon = Icon.FromHandle(ptrOfSmallIcons(0))
+            oIcon = Icon.FromHandle(ptrOfSmallIcons(0)).Clone()
         End If
+        DestroyIcon(ptrOfLargeIcons(0))
+        DestroyIcon(ptrOfSmallIcons(0))
         ptrOfLargeIcons(0) = IntPtr.Zero
         ptrOfSmallIcons(0) = IntPtr.Zero
         Return oIcon

@@ -1,11 +1,13 @@
 /*
  * Stand-in for the few Windows DLL calls that SharedCode declares (KERNEL32.DLL, kernel32.dll,
- * shell32, shell32.dll). Windows DLLs are not to be had under Mono, so SharedCode.dll.config maps
- * those names to this library. It holds only the five functions SharedCode calls:
+ * shell32, shell32.dll, user32.dll). Windows DLLs are not to be had under Mono, so
+ * SharedCode.dll.config maps those names to this library. It holds only the six functions
+ * SharedCode calls:
  *   GetPrivateProfileStringA / WritePrivateProfileStringA  - INI files (IniFile.vb)
  *   SetProcessWorkingSetSize                               - Misc.SaveMemory
  *   SHGetFileInfo / ExtractIconEx                          - ExtractIcon.vb; a blank placeholder
  *     icon of the asked size (16x16 small, 32x32 large) stands in for the shell's art.
+ *   DestroyIcon                                            - ExtractIcon.vb, frees such an icon
  * Built by SharedCode.vbproj with gcc.
  */
 #include <ctype.h>
@@ -166,13 +168,14 @@ int SetProcessWorkingSetSize(void *process, intptr_t minimum, intptr_t maximum)
     return 1;
 }
 
+static int (*dispose)(void *);
+
 /* A blank icon as libgdiplus makes it, the handle form Mono's Icon.FromHandle takes. */
 static void *blank_icon(int side)
 {
     static int (*startup)(uintptr_t *, const void *, void *);
     static int (*from_scan0)(int, int, int, int, unsigned char *, void **);
     static int (*to_hicon)(void *, void **);
-    static int (*dispose)(void *);
     if (!startup) {
         void *gdi = dlopen("libgdiplus.so.0", RTLD_NOW);
         if (!gdi)
@@ -216,4 +219,10 @@ int ExtractIconEx(const char *file, int index, void **large, void **small, int c
             small[i] = blank_icon(16);
     }
     return count;
+}
+
+/* The icon is a libgdiplus image, made by blank_icon. */
+int DestroyIcon(void *icon)
+{
+    return icon && dispose && dispose(icon) == 0;
 }
