@@ -98,7 +98,7 @@ Public Class LogFile
                     File.Move(_fileLoc & ".archive", _fileLoc)
                 End If
             Catch ex2 As Exception
-                showError("Unable to recover archived log file. The archived log file might have been lost. " & ex.Message & vbNewLine & vbNewLine & "This will not affect your use of TouchType. A new log file will be created for you.")
+                showError("Unable to recover archived log file. The archived log file might have been lost. " & ex2.Message & vbNewLine & vbNewLine & "This will not affect your use of TouchType. A new log file will be created for you.")
                 Exit Sub
             End Try
             showError("Error while archiving log file. " & ex.Message & vbNewLine & "The log file was not modified.")
@@ -134,7 +134,7 @@ Public Class LogFile
                     File.Move(_fileLoc & ".archive", _fileLoc)
                 End If
             Catch ex2 As Exception
-                showError("Unable to recover archived log file. The archived log file might have been lost. " & ex.Message & vbNewLine & vbNewLine & "This will not affect your use of TouchType. A new log file will be created for you.")
+                showError("Unable to recover archived log file. The archived log file might have been lost. " & ex2.Message & vbNewLine & vbNewLine & "This will not affect your use of TouchType. A new log file will be created for you.")
                 Exit Sub
             End Try
             showError("Unable to save the last few entries of the archived log file into the new log file. " & ex.Message & vbNewLine & vbNewLine & "This will not affect your use of TouchType.")

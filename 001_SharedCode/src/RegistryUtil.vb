@@ -8,10 +8,11 @@ Public Class RegistryUtil
         Dim theKey As RegistryKey
         theKey = Registry.LocalMachine.OpenSubKey(key, True)
         If theKey Is Nothing Then
-            Registry.LocalMachine.CreateSubKey(key)
+            Registry.LocalMachine.CreateSubKey(key).Close()
             theKey = Registry.LocalMachine.OpenSubKey(key, True)
         End If
         theKey.SetValue(name, value)
+        theKey.Close()
 
     End Function
 
@@ -34,6 +35,7 @@ Public Class RegistryUtil
         End If
 
         returnValue = theKey.GetValue(name)
+        theKey.Close()
         ' A missing key or value gives defaultValue, or "" when defaultValue is Nothing. An empty
         ' stored string returns defaultValue unchanged, which can be Nothing.
         If returnValue Is Nothing Then
