@@ -95,5 +95,7 @@ Public Class ExceptionUtilTests
         Dim ex As Exception = Translated("999")
         Assert.IsType(Of Exception)(ex)
         Assert.IsType(Of SoapException)(ex.InnerException)
+        Dim bare As New SoapException("fault", SoapException.ServerFaultCode)
+        Assert.Same(bare, Assert.ThrowsAny(Of Exception)(Sub() ExceptionUtil.translateSoapException(bare)).InnerException)
     End Sub
 End Class

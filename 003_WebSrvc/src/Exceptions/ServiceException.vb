@@ -116,7 +116,7 @@ Public Class ExceptionUtil
         Dim exceptionCode As String
         Dim exceptionDesc As String
         Dim doc As XmlDocument = New XmlDocument
-        doc.LoadXml(exc.Detail.InnerXml)
+        If Not exc.Detail Is Nothing Then doc.LoadXml(exc.Detail.InnerXml)
         Dim list As XmlNodeList = doc.GetElementsByTagName("code")
         Dim node As XmlNode
         ' If the detail has several code elements, the last one wins. With none, the code stays
