@@ -55,7 +55,7 @@ namespace Javelin
 			// Each handler reads config\<name>.ini, using a section named after the handler.
 			IniFile INI = new SharedCode.IniFile(AppDomain.CurrentDomain.BaseDirectory 
 				+ "config\\" + handler.Name + ".ini");
-			if(INI == null)
+			if(!FileUtil.FileExists(INI.filePath))
 				throw new global::Javelin.HandlerNotFoundException(
 					"No cofig file was found for handler " + handler.Name, null);
 			handler.ArchiveFolder 	=			INI.getIniParameter(handler.Name, "archiveFolder");

@@ -32,12 +32,12 @@ namespace Javelin
 		{
 			// The name tells the UI thread apart from the "InitApp" worker when debugging.
 			Thread.CurrentThread.Name = "Main";
+			Application.EnableVisualStyles(); 
 			if(!InitApp())
 				MessageBox.Show("Unable to Initialize Application. Fatal Error. The app will now exit.");
 			else
 			{
 				Form theForm = new FormMain(); 
-				Application.EnableVisualStyles(); 
 				Application.Run(theForm); 
 			}
 		}

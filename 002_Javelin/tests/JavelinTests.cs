@@ -91,6 +91,12 @@ namespace Javelin.Tests
 		}
 
 		[Fact]
+		public void HandlerWithoutConfigFileIsHandlerNotFound()
+		{
+			Assert.Throws<HandlerNotFoundException>(() => Handlers.ReadHandlerSettings("unconfigured"));
+		}
+
+		[Fact]
 		public void HandlerSendsAndArchivesRootAndSubfolderFiles()
 		{
 			FileHandler handler = Configured("adt", "password", "81");
