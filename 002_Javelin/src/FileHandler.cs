@@ -145,7 +145,8 @@ namespace Javelin
 		private void ProcessFile(InterfaceFile file)
 		{
 			string filepath = file.FilePath;
-			if(FileUtil.IsLocked(filepath))
+			// A file taken away since the folder was listed is skipped like a locked one.
+			if(!FileUtil.FileExists(filepath) || FileUtil.IsLocked(filepath))
 			{
 				_ignoreFilePaths.Remove(filepath);
 				return;
