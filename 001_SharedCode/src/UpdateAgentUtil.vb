@@ -57,17 +57,17 @@ Public Class UpdateAgentUtil
     ''' </summary>
     Public Shared Function getCollection(ByVal stream As Stream) As Collection
         Dim theStream As StreamReader
-        Dim theHash As Collection
-        theHash = New Collection
+        Dim theCollection As Collection
+        theCollection = New Collection
         Dim line As String
         theStream = New StreamReader(stream, System.Text.Encoding.ASCII)
         theStream.BaseStream.Seek(0, SeekOrigin.Begin)
         While theStream.Peek() > -1
             line = theStream.ReadLine()
-            theHash.Add(line)
+            theCollection.Add(line)
         End While
         theStream.Close()
-        Return theHash
+        Return theCollection
     End Function
 
     ''' <summary>
