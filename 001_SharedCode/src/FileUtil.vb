@@ -75,8 +75,7 @@ Public Class FileUtil
     ''' </summary>
     Public Shared Function GetMemoryStream(ByVal filename As String) As MemoryStream
         Dim bytes() As Byte = ReadFile(filename)
-        Dim m As New MemoryStream(bytes)
-        Return m
+        Return New MemoryStream(bytes)
     End Function
 
     ''' <summary>
@@ -307,7 +306,7 @@ Public Class FileUtil
         If size < 1024 Then
             Return "1 KB"
         End If
-        size = Math.Round(CType(size / 1024, Double))
+        size = Math.Round(size / 1024)
         Return Format(size, "#,##0") & " KB"
     End Function
 

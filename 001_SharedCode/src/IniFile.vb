@@ -41,7 +41,7 @@ Public Class IniFile
     ''' <summary>
     ''' Leaves the path empty, so filePath must be set before any read or write.
     ''' </summary>
-    Public Sub New() 'creator/config compatibility overload.  TOUCH-1874
+    Public Sub New() 'creator/config compatibility overload.
         fileLoc = ""
     End Sub 
     Public Property filePath() As String

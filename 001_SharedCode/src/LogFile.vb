@@ -8,7 +8,6 @@ Public Class LogFile
     Private _fileLoc As String
     Private _autoClean As Boolean
     Private _logLevel As LogLevel
-    Private _file As File
     Private _writer As StreamWriter
     ''' <summary>
     ''' Clean uses this byte count both as the size that triggers it and as the tail it keeps.

@@ -9,7 +9,6 @@ Public Class ZipUtil
     Public Shared Function getZipEntry(ByRef zipBytes As Byte(), ByVal entryName As String) As Byte()
         Dim ZipStream As ICSharpCode.SharpZipLib.Zip.ZipInputStream
         Dim entry As ICSharpCode.SharpZipLib.Zip.ZipEntry
-        Dim reader As BinaryReader
         Dim stillReading As Boolean
         Dim foundEntry As Boolean
 
