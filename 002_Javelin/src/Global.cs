@@ -89,9 +89,8 @@ namespace Javelin
 		public static DialogResult ShowUpdateNotice()
 		{
 			// Yes is the default button, so pressing Enter accepts the update.
-			DialogResult dr = MessageBox.Show("An update for Javelin is available. Do you want to update the application now?",
+			return MessageBox.Show("An update for Javelin is available. Do you want to update the application now?",
 				"Update Available", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1);
-			return dr;
 		}
 
 

@@ -118,9 +118,6 @@ Public Class TransWrapper
     ''' Throws ServerConnTimedOut after two minutes.
     ''' </summary>
     Public Function canWeTalk() As Boolean
-        Dim result As Boolean
-
-
         Dim startTime As DateTime
 
         Try
@@ -143,8 +140,7 @@ Public Class TransWrapper
                 ' sooner when the reply arrives.
                 rqst.AsyncWaitHandle.WaitOne(100, False)
             Loop
-            result = mywebref.EndcanWeTalk(rqst)
-            Return result
+            Return mywebref.EndcanWeTalk(rqst)
         Catch wexc As Net.WebException
         Catch ex As System.Web.Services.Protocols.SoapException
             ' This always throws, so a SOAP fault never returns a value from here.
